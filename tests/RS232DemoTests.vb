@@ -67,10 +67,13 @@ Public Class RS232DemoTests
 
     <Fact>
     Public Sub IdentifiesTheDeviceAndItsLines()
-        StartWithTwoLines()
+        Start()
+        ' Frames for a line without a row, before the F frame or beyond its count, are dropped.
+        Send("SS11123XSS2F0001XSS31456XSS21789X")
+        Assert.True(WaitFor(Function() Form.ListView1.Items.Count = 2 AndAlso Form.ListView1.Items(1).SubItems(1).Text = "789"))
         Assert.Equal("裝置序號：0001", Form.Label1.Text)
         Assert.Equal({"1", "", "", ""}, Row(Form.ListView1, 0))
-        Assert.Equal({"2", "", "", ""}, Row(Form.ListView1, 1))
+        Assert.Equal({"2", "789", "", ""}, Row(Form.ListView1, 1))
     End Sub
 
     <Fact>

@@ -60,6 +60,10 @@ Public Class Form1
 
                     CCommData = Microsoft.VisualBasic.Left(CommData, InStr(CommData, "X") - 1)
                     CommData = Mid(CommData, InStr(CommData, "X") + 1)
+                    ' A line frame for a line without a row (before the "F" frame, or beyond its
+                    ' count) is dropped.
+                    Line = Val(Mid(CCommData, 3, 1))
+                    If Mid(CCommData, 4, 1) <> "F" And (Line < 1 Or Line > ListView1.Items.Count) Then Continue While
 
                     ' Char 3 is the line (the line count for "F"), char 4 the type, char 5 on the
                     ' data. E.g. "SS2F0001" gives 2 lines and serial "0001".
