@@ -55,7 +55,7 @@ Public Class Form1
                 CommData = Mid(CommData, InStr(CommData, "SS"))
 
                 If InStr(CommData, "X") > 0 Then
-                    Dim CCommData, Site As String
+                    Dim CCommData, PickupState As String
                     Dim Line As Integer
 
                     CCommData = Microsoft.VisualBasic.Left(CommData, InStr(CommData, "X") - 1)
@@ -102,8 +102,8 @@ Public Class Form1
                         Case "4"
                             '摘機(Yes/No)
                             Line = Val(Mid(CCommData, 3, 1))
-                            Site = Mid(CCommData, 5, 1)
-                            Select Case Site
+                            PickupState = Mid(CCommData, 5, 1)
+                            Select Case PickupState
                                 Case "0"
                                     ListView1.Items(Line - 1).SubItems(3).Text = ""
                                     ListView1.Items(Line - 1).SubItems(1).Text = ""
