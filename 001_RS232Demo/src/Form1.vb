@@ -85,23 +85,19 @@ Public Class Form1
                             Next
                         Case "1"
                             '電話號碼
-                            Line = Val(Mid(CCommData, 3, 1))
                             CCommData = Mid(CCommData, 5)
                             ListView1.Items(Line - 1).SubItems(1).Text = CCommData
 
                         Case "2"
                             '響鈴 On
-                            Line = Val(Mid(CCommData, 3, 1))
                             ListView1.Items(Line - 1).SubItems(2).Text = "On"
                         Case "3"
                             '響鈴 Off
-                            Line = Val(Mid(CCommData, 3, 1))
                             ListView1.Items(Line - 1).SubItems(2).Text = ""
                             '如果沒有摘機，就清除電話號碼
                             If ListView1.Items(Line - 1).SubItems(3).Text = "" Then ListView1.Items(Line - 1).SubItems(1).Text = ""
                         Case "4"
                             '摘機(Yes/No)
-                            Line = Val(Mid(CCommData, 3, 1))
                             PickupState = Mid(CCommData, 5, 1)
                             Select Case PickupState
                                 Case "0"
@@ -112,7 +108,6 @@ Public Class Form1
                             End Select
                         Case "5"
                             '電話號碼
-                            Line = Val(Mid(CCommData, 3, 1))
                             CCommData = Mid(CCommData, 5)
                             ' Type 5 adds to the number, where type 1 replaces it.
                             ListView1.Items(Line - 1).SubItems(1).Text &= CCommData
